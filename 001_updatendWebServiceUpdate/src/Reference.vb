@@ -192,6 +192,386 @@ Public Class ndGetFileResponseBody
 End Class
 
 <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.ServiceModel.MessageContractAttribute(IsWrapped:=false),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class ndGetLicenzaRequest
+    
+    <System.ServiceModel.MessageBodyMemberAttribute(Name:="ndGetLicenza", Namespace:="http://tempuri.org/", Order:=0)>  _
+    Public Body As update.ndWebServiceUpdate.ndGetLicenzaRequestBody
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal Body As update.ndWebServiceUpdate.ndGetLicenzaRequestBody)
+        MyBase.New
+        Me.Body = Body
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.Runtime.Serialization.DataContractAttribute([Namespace]:="http://tempuri.org/")>  _
+Public Class ndGetLicenzaRequestBody
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=0)>  _
+    Public software As String
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=1)>  _
+    Public par() As Byte
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal software As String, ByVal par() As Byte)
+        MyBase.New
+        Me.software = software
+        Me.par = par
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.ServiceModel.MessageContractAttribute(IsWrapped:=false),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class ndGetLicenzaResponse
+    
+    <System.ServiceModel.MessageBodyMemberAttribute(Name:="ndGetLicenzaResponse", Namespace:="http://tempuri.org/", Order:=0)>  _
+    Public Body As update.ndWebServiceUpdate.ndGetLicenzaResponseBody
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal Body As update.ndWebServiceUpdate.ndGetLicenzaResponseBody)
+        MyBase.New
+        Me.Body = Body
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.Runtime.Serialization.DataContractAttribute([Namespace]:="http://tempuri.org/")>  _
+Public Class ndGetLicenzaResponseBody
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=0)>  _
+    Public ndGetLicenzaResult() As Byte
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal ndGetLicenzaResult() As Byte)
+        MyBase.New
+        Me.ndGetLicenzaResult = ndGetLicenzaResult
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.ServiceModel.MessageContractAttribute(IsWrapped:=false),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class ndGetVersionRequest
+    
+    <System.ServiceModel.MessageBodyMemberAttribute(Name:="ndGetVersion", Namespace:="http://tempuri.org/", Order:=0)>  _
+    Public Body As update.ndWebServiceUpdate.ndGetVersionRequestBody
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal Body As update.ndWebServiceUpdate.ndGetVersionRequestBody)
+        MyBase.New
+        Me.Body = Body
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.Runtime.Serialization.DataContractAttribute([Namespace]:="http://tempuri.org/")>  _
+Public Class ndGetVersionRequestBody
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=0)>  _
+    Public software As String
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=1)>  _
+    Public par() As Byte
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal software As String, ByVal par() As Byte)
+        MyBase.New
+        Me.software = software
+        Me.par = par
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.ServiceModel.MessageContractAttribute(IsWrapped:=false),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class ndGetVersionResponse
+    
+    <System.ServiceModel.MessageBodyMemberAttribute(Name:="ndGetVersionResponse", Namespace:="http://tempuri.org/", Order:=0)>  _
+    Public Body As update.ndWebServiceUpdate.ndGetVersionResponseBody
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal Body As update.ndWebServiceUpdate.ndGetVersionResponseBody)
+        MyBase.New
+        Me.Body = Body
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.Runtime.Serialization.DataContractAttribute([Namespace]:="http://tempuri.org/")>  _
+Public Class ndGetVersionResponseBody
+    
+    <System.Runtime.Serialization.DataMemberAttribute(Order:=0)>  _
+    Public ndGetVersionResult As Integer
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal ndGetVersionResult As Integer)
+        MyBase.New
+        Me.ndGetVersionResult = ndGetVersionResult
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.ServiceModel.MessageContractAttribute(IsWrapped:=false),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class ndSetNewVersionRequest
+    
+    <System.ServiceModel.MessageBodyMemberAttribute(Name:="ndSetNewVersion", Namespace:="http://tempuri.org/", Order:=0)>  _
+    Public Body As update.ndWebServiceUpdate.ndSetNewVersionRequestBody
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal Body As update.ndWebServiceUpdate.ndSetNewVersionRequestBody)
+        MyBase.New
+        Me.Body = Body
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.Runtime.Serialization.DataContractAttribute([Namespace]:="http://tempuri.org/")>  _
+Public Class ndSetNewVersionRequestBody
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=0)>  _
+    Public software As String
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=1)>  _
+    Public par() As Byte
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal software As String, ByVal par() As Byte)
+        MyBase.New
+        Me.software = software
+        Me.par = par
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.ServiceModel.MessageContractAttribute(IsWrapped:=false),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class ndSetNewVersionResponse
+    
+    <System.ServiceModel.MessageBodyMemberAttribute(Name:="ndSetNewVersionResponse", Namespace:="http://tempuri.org/", Order:=0)>  _
+    Public Body As update.ndWebServiceUpdate.ndSetNewVersionResponseBody
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal Body As update.ndWebServiceUpdate.ndSetNewVersionResponseBody)
+        MyBase.New
+        Me.Body = Body
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.Runtime.Serialization.DataContractAttribute([Namespace]:="http://tempuri.org/")>  _
+Public Class ndSetNewVersionResponseBody
+    
+    <System.Runtime.Serialization.DataMemberAttribute(Order:=0)>  _
+    Public ndSetNewVersionResult As Integer
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal ndSetNewVersionResult As Integer)
+        MyBase.New
+        Me.ndSetNewVersionResult = ndSetNewVersionResult
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.ServiceModel.MessageContractAttribute(IsWrapped:=false),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class ndGetUpdateHashRequest
+    
+    <System.ServiceModel.MessageBodyMemberAttribute(Name:="ndGetUpdateHash", Namespace:="http://tempuri.org/", Order:=0)>  _
+    Public Body As update.ndWebServiceUpdate.ndGetUpdateHashRequestBody
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal Body As update.ndWebServiceUpdate.ndGetUpdateHashRequestBody)
+        MyBase.New
+        Me.Body = Body
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.Runtime.Serialization.DataContractAttribute([Namespace]:="http://tempuri.org/")>  _
+Public Class ndGetUpdateHashRequestBody
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=0)>  _
+    Public software As String
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=1)>  _
+    Public par() As Byte
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal software As String, ByVal par() As Byte)
+        MyBase.New
+        Me.software = software
+        Me.par = par
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.ServiceModel.MessageContractAttribute(IsWrapped:=false),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class ndGetUpdateHashResponse
+    
+    <System.ServiceModel.MessageBodyMemberAttribute(Name:="ndGetUpdateHashResponse", Namespace:="http://tempuri.org/", Order:=0)>  _
+    Public Body As update.ndWebServiceUpdate.ndGetUpdateHashResponseBody
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal Body As update.ndWebServiceUpdate.ndGetUpdateHashResponseBody)
+        MyBase.New
+        Me.Body = Body
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.Runtime.Serialization.DataContractAttribute([Namespace]:="http://tempuri.org/")>  _
+Public Class ndGetUpdateHashResponseBody
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=0)>  _
+    Public ndGetUpdateHashResult() As Byte
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal ndGetUpdateHashResult() As Byte)
+        MyBase.New
+        Me.ndGetUpdateHashResult = ndGetUpdateHashResult
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.ServiceModel.MessageContractAttribute(IsWrapped:=false),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class ndGetUpdateFileRequest
+    
+    <System.ServiceModel.MessageBodyMemberAttribute(Name:="ndGetUpdateFile", Namespace:="http://tempuri.org/", Order:=0)>  _
+    Public Body As update.ndWebServiceUpdate.ndGetUpdateFileRequestBody
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal Body As update.ndWebServiceUpdate.ndGetUpdateFileRequestBody)
+        MyBase.New
+        Me.Body = Body
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.Runtime.Serialization.DataContractAttribute([Namespace]:="http://tempuri.org/")>  _
+Public Class ndGetUpdateFileRequestBody
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=0)>  _
+    Public software As String
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=1)>  _
+    Public par() As Byte
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal software As String, ByVal par() As Byte)
+        MyBase.New
+        Me.software = software
+        Me.par = par
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.ServiceModel.MessageContractAttribute(IsWrapped:=false),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class ndGetUpdateFileResponse
+    
+    <System.ServiceModel.MessageBodyMemberAttribute(Name:="ndGetUpdateFileResponse", Namespace:="http://tempuri.org/", Order:=0)>  _
+    Public Body As update.ndWebServiceUpdate.ndGetUpdateFileResponseBody
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal Body As update.ndWebServiceUpdate.ndGetUpdateFileResponseBody)
+        MyBase.New
+        Me.Body = Body
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.Runtime.Serialization.DataContractAttribute([Namespace]:="http://tempuri.org/")>  _
+Public Class ndGetUpdateFileResponseBody
+    
+    <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=0)>  _
+    Public ndGetUpdateFileResult() As Byte
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    Public Sub New(ByVal ndGetUpdateFileResult() As Byte)
+        MyBase.New
+        Me.ndGetUpdateFileResult = ndGetUpdateFileResult
+    End Sub
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
  System.ServiceModel.ServiceContractAttribute(ConfigurationName:="ndWebServiceUpdate.ndWebServiceUpdateSoap")>  _
 Public Interface ndWebServiceUpdateSoap
     
