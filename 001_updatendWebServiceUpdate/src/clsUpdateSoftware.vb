@@ -46,7 +46,7 @@ Public Module nd_updateSoftware
         ''' </summary>
         Public Sub ndUpdate()
             Process.Start(_pathUpdate, """" & _software & """ """ & _pathFileConfig & """ " & _newVersion & " " & Process.GetCurrentProcess.Id)
-            End
+            Environment.Exit(0)
         End Sub
     End Class
 End Module
