@@ -528,6 +528,7 @@ Public Class frmMelaOffline
         Else
             MsgBox("Utente o password non validi", MsgBoxStyle.OkOnly, "Attenzione")
             Application.Exit()
+            End 'Application.Exit non ferma l'operazione in corso
         End If
 
     End Sub

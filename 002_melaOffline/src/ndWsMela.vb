@@ -570,3 +570,263 @@ Public Class ndWsMela
         MyBase.CancelAsync(userState)
     End Sub
 End Class
+
+Public Delegate Sub ndGetVersionCompletedEventHandler(ByVal sender As Object, ByVal e As ndGetVersionCompletedEventArgs)
+
+Public Class ndGetVersionCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As String
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),String)
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndGetFilesHashCompletedEventHandler(ByVal sender As Object, ByVal e As ndGetFilesHashCompletedEventArgs)
+
+Public Class ndGetFilesHashCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As Byte()
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),Byte())
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndGetFileCompletedEventHandler(ByVal sender As Object, ByVal e As ndGetFileCompletedEventArgs)
+
+Public Class ndGetFileCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As Byte()
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),Byte())
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndGetLstAziendeCompletedEventHandler(ByVal sender As Object, ByVal e As ndGetLstAziendeCompletedEventArgs)
+
+Public Class ndGetLstAziendeCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As System.Data.DataTable
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),System.Data.DataTable)
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndLockLstAziendeCompletedEventHandler(ByVal sender As Object, ByVal e As ndLockLstAziendeCompletedEventArgs)
+
+Public Class ndLockLstAziendeCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As String
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),String)
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndGetCreateTableScriptCompletedEventHandler(ByVal sender As Object, ByVal e As ndGetCreateTableScriptCompletedEventArgs)
+
+Public Class ndGetCreateTableScriptCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As String()
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),String())
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndGetCreateViewsScriptCompletedEventHandler(ByVal sender As Object, ByVal e As ndGetCreateViewsScriptCompletedEventArgs)
+
+Public Class ndGetCreateViewsScriptCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As String()
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),String())
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndGetTableDataCompletedEventHandler(ByVal sender As Object, ByVal e As ndGetTableDataCompletedEventArgs)
+
+Public Class ndGetTableDataCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As System.Data.DataTable
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),System.Data.DataTable)
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndNewIdCompletedEventHandler(ByVal sender As Object, ByVal e As ndNewIdCompletedEventArgs)
+
+Public Class ndNewIdCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As Long
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),Long)
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndStartUploadCompletedEventHandler(ByVal sender As Object, ByVal e As ndStartUploadCompletedEventArgs)
+
+Public Class ndStartUploadCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As Integer
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),Integer)
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndSendTableDataCompletedEventHandler(ByVal sender As Object, ByVal e As ndSendTableDataCompletedEventArgs)
+
+Public Class ndSendTableDataCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As Boolean
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),Boolean)
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndFinishUploadCompletedEventHandler(ByVal sender As Object, ByVal e As ndFinishUploadCompletedEventArgs)
+
+Public Class ndFinishUploadCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As Boolean
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),Boolean)
+        End Get
+    End Property
+End Class
+
+Public Delegate Sub ndGetTableUsersCompletedEventHandler(ByVal sender As Object, ByVal e As ndGetTableUsersCompletedEventArgs)
+
+Public Class ndGetTableUsersCompletedEventArgs
+    Inherits System.ComponentModel.AsyncCompletedEventArgs
+    
+    Private results() As Object
+    
+    Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        MyBase.New(exception, cancelled, userState)
+        Me.results = results
+    End Sub
+    
+    Public ReadOnly Property Result() As System.Data.DataTable
+        Get
+            Me.RaiseExceptionIfNecessary
+            Return CType(Me.results(0),System.Data.DataTable)
+        End Get
+    End Property
+End Class
