@@ -730,6 +730,8 @@ Partial Public Module ndDb
                             _cmd.Connection = cn
                             ndExeNonQuery = _DbCommand.ndExeNonQuery(_cmd)
                         End Using
+                        ' la connessione chiusa non resta sul comando
+                        _cmd.Connection = Nothing
                     Else
                         ndExeNonQuery = _DbCommand.ndExeNonQuery(_cmd)
                     End If
