@@ -53,10 +53,10 @@ Public Class clsWsMela
             Return ndCmd(sql, par).ExecuteScalar
         End SyncLock
     End Function
-    Private Function ndDT(ByVal sql As String, ByVal nome As String) As DataTable
+    Private Function ndDT(ByVal sql As String, ByVal nome As String, ByVal ParamArray par() As Object) As DataTable
         Dim dt As New DataTable(nome)
         SyncLock cn
-            Using da As New SqliteDataAdapter(ndCmd(sql, {}))
+            Using da As New SqliteDataAdapter(ndCmd(sql, par))
                 da.Fill(dt)
             End Using
         End SyncLock
@@ -80,7 +80,7 @@ Public Class clsWsMela
     End Function
 
     Public Function ndGetLstAziende(ByVal id_users As Long) As DataTable Implements IwsMela.ndGetLstAziende
-        Return ndDT("select a.* from aziende a join users_aziende ua on ua.id_aziende=a.id where ua.id_users=" & id_users & " order by a.id", "aziende")
+        Return ndDT("select a.* from aziende a join users_aziende ua on ua.id_aziende=a.id where ua.id_users=@p0 order by a.id", "aziende", id_users)
     End Function
 
     Public Function ndLockLstAziende(ByVal id_users As Long, ByVal pcDownload As String, ByVal lstIdAziende() As Long) As String Implements IwsMela.ndLockLstAziende
@@ -88,7 +88,7 @@ Public Class clsWsMela
         SyncLock cn
             Using t As SqliteTransaction = cn.BeginTransaction
                 For Each id_aziende As Long In lstIdAziende
-                    If ndScalar("select count(*) from aziendeOffLine where id_Aziende=" & id_aziende) > 0 Then Return "" 'già bloccata: rollback
+                    If ndScalar("select count(*) from aziendeOffLine where id_Aziende=@p0", id_aziende) > 0 Then Return "" 'già bloccata: rollback
                     ndExe("insert into aziendeOffLine select ifnull(max(id),0)+1, @p0, @p1, @p2, @p3 from aziendeOffLine", id_aziende, id_users, ora, pcDownload)
                 Next
                 t.Commit()
@@ -128,7 +128,7 @@ Public Class clsWsMela
     Public Function ndNewId(ByVal range As Long) As Long Implements IwsMela.ndNewId
         SyncLock cn
             ndNewId = ndScalar("select id from _id")
-            ndExe("update _id set id=id+" & range)
+            ndExe("update _id set id=id+@p0", range)
         End SyncLock
     End Function
 
