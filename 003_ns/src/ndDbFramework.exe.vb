@@ -37,10 +37,17 @@ Partial Public Module ndDb
             End Using
         End Function
 
-        Public Function ndExeDR(ByVal qry As String) As DataRow Implements iDb(Of T1, T2, T3, T4).ndExeDR
+        ''' <summary>
+        ''' esegue f sulla query, con una connessione aperta per l'occasione
+        ''' </summary>
+        Private Function ndExe(Of R)(ByVal qry As String, ByVal f As Func(Of Common.DbCommand, R)) As R
             Using cn = ndOpenCn()
-                Return _DbCommand.ndExeDR(_DbCommand.ndNewCmd(cn, qry))
+                Return f(_DbCommand.ndNewCmd(cn, qry))
             End Using
+        End Function
+
+        Public Function ndExeDR(ByVal qry As String) As DataRow Implements iDb(Of T1, T2, T3, T4).ndExeDR
+            Return ndExe(qry, AddressOf _DbCommand.ndExeDR)
         End Function
 
         Public Function ndExeDR(ByVal cmd As T3) As DataRow Implements iDb(Of T1, T2, T3, T4).ndExeDR
@@ -48,9 +55,7 @@ Partial Public Module ndDb
         End Function
 
         Public Function ndExeDT(ByVal qry As String) As DataTable Implements iDb(Of T1, T2, T3, T4).ndExeDT
-            Using cn = ndOpenCn()
-                Return _DbCommand.ndExeDT(_DbCommand.ndNewCmd(cn, qry))
-            End Using
+            Return ndExe(qry, AddressOf _DbCommand.ndExeDT)
         End Function
 
         Public Function ndExeDT(ByVal cmd As T3) As DataTable Implements iDb(Of T1, T2, T3, T4).ndExeDT
@@ -58,9 +63,7 @@ Partial Public Module ndDb
         End Function
 
         Public Function ndExeNonQuery(ByVal qry As String) As Integer Implements iDb(Of T1, T2, T3, T4).ndExeNonQuery
-            Using cn = ndOpenCn()
-                Return _DbCommand.ndExeNonQuery(_DbCommand.ndNewCmd(cn, qry))
-            End Using
+            Return ndExe(qry, AddressOf _DbCommand.ndExeNonQuery)
         End Function
 
         Public Function ndExeNonQuery(ByVal cmd As T3) As Integer Implements iDb(Of T1, T2, T3, T4).ndExeNonQuery
@@ -68,9 +71,7 @@ Partial Public Module ndDb
         End Function
 
         Public Function ndExeScalar(ByVal qry As String) As Object Implements iDb(Of T1, T2, T3, T4).ndExeScalar
-            Using cn = ndOpenCn()
-                Return _DbCommand.ndExeScalar(_DbCommand.ndNewCmd(cn, qry))
-            End Using
+            Return ndExe(qry, AddressOf _DbCommand.ndExeScalar)
         End Function
 
         Public Function ndExeScalar(ByVal cmd As T3) As Object Implements iDb(Of T1, T2, T3, T4).ndExeScalar
