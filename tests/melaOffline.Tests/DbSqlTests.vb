@@ -120,8 +120,11 @@ Public Class DbSqlTests
             tr.Rollback()
         End Using
         Assert.Equal("r1r2", String.Join("", _db.ndExeDT("select nome from n6 order by id").Rows.Cast(Of DataRow).Select(Function(r) r(0))))
-        t.ndGetCmdInsertToTable("n6b", "doc").ndExeNonQuery(dt.Rows(2))
-        Assert.Equal("r3", _db.ndExeScalar("select nome from n6b"))
+        ' each call without a connection opens its own
+        Dim insB = t.ndGetCmdInsertToTable("n6b", "doc")
+        insB.ndExeNonQuery(dt.Rows(2))
+        insB.ndExeNonQuery(dt.Rows(0))
+        Assert.Equal("r1r3", String.Join("", _db.ndExeDT("select nome from n6b order by id").Rows.Cast(Of DataRow).Select(Function(r) r(0))))
         ' a column of the row that the command excludes
         Dim dt2 = _db.ndExeDT("select * from n6")
         Assert.Throws(Of IndexOutOfRangeException)(Function() ins.ndExeNonQuery(dt2.Rows(0)))
