@@ -79,7 +79,7 @@ Public Module _byteArray
             End If
             If (i + 1) * 2 >= maxCodeLength Then Exit For
         Next
-        If (i + 1) * 2 > maxCodeLength Then
+        If i < arrayByte.Length AndAlso (i + 1) * 2 > maxCodeLength Then
             Return rit.Substring(0, rit.Length - 1)
         End If
         Return rit
@@ -124,12 +124,13 @@ Public Module _byteArray
         Dim result(999) As Byte
         Dim bytesOutput As Integer
         Dim read As New System.IO.MemoryStream(dati)
-        Dim str As New System.IO.Compression.GZipStream(read, System.IO.Compression.CompressionMode.Decompress, True)
-        Do
-            bytesOutput = str.Read(result, 0, 1000)
-            If bytesOutput = 0 Then Exit Do
-            streamOutput.Write(result, 0, bytesOutput)
-        Loop
+        Using str As New System.IO.Compression.GZipStream(read, System.IO.Compression.CompressionMode.Decompress, True)
+            Do
+                bytesOutput = str.Read(result, 0, 1000)
+                If bytesOutput = 0 Then Exit Do
+                streamOutput.Write(result, 0, bytesOutput)
+            Loop
+        End Using
     End Sub
 #End Region
 #End Region

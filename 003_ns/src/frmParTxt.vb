@@ -62,7 +62,8 @@ Public Class frmParTxt
         For Each oRow As DataGridViewRow In dgv.Rows
             ' The placeholder row for new entries holds no data and is skipped.
             If Not oRow.IsNewRow Then
-                _ParTxt.ndLstItem.Add(CStr(oRow.Cells("key").Value), CStr(oRow.Cells("value").Value))
+                ' An empty cell saves as "", and a repeated key keeps the last value, as ndLoad does.
+                _ParTxt.item(CStr(nvl(oRow.Cells("key").Value, ""))) = CStr(nvl(oRow.Cells("value").Value, ""))
             End If
         Next
 

@@ -20,7 +20,7 @@ Public Module ndSystem
             ByVal dwLogonProvider As Integer,
             ByRef phToken As IntPtr) As Boolean
 
-            Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Long) As Long
+            Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As IntPtr) As Boolean
             '***************************************************************
             Private Const LOGON32_PROVIDER_DEFAULT As Integer = 0
             Private Const LOGON32_LOGON_NETWORK As Integer = 3
@@ -47,14 +47,15 @@ Public Module ndSystem
             ''' </summary>
             Public Shared Function ndCheckWindowsUser(ByVal userName As String, ByVal domain As String, ByVal pwd As String, ByVal path As String) As Boolean
                 Dim domainUserName As String = domain & "\" & userName
-                Dim entry As New DirectoryServices.DirectoryEntry(path, domainUserName, pwd)
                 Dim rit As Boolean
-                Try
-                    Dim btest As Object = entry.NativeObject
-                    rit = True
-                Catch ex As System.Exception
-                    rit = False
-                End Try
+                Using entry As New DirectoryServices.DirectoryEntry(path, domainUserName, pwd)
+                    Try
+                        Dim btest As Object = entry.NativeObject
+                        rit = True
+                    Catch ex As System.Exception
+                        rit = False
+                    End Try
+                End Using
                 Return rit
             End Function
             '***************************************************************
@@ -67,24 +68,26 @@ Public Module ndSystem
             '***************************************************************
             Public Shared Function ndGetComputerNameList(ByVal domainName As String) As List(Of String)
                 Dim rit As New List(Of String)
-                Dim entry As New DirectoryServices.DirectoryEntry("LDAP://" & domainName)
-                Dim mySearcher As New DirectoryServices.DirectorySearcher(entry)
-                mySearcher.Filter = "(objectClass=computer)"
-                Dim lst As DirectoryServices.SearchResultCollection = mySearcher.FindAll()
-                For i As Integer = 0 To lst.Count - 1
-                    rit.Add(lst(i).Properties("name")(0))
-                Next
+                Using entry As New DirectoryServices.DirectoryEntry("LDAP://" & domainName), mySearcher As New DirectoryServices.DirectorySearcher(entry)
+                    mySearcher.Filter = "(objectClass=computer)"
+                    Using lst As DirectoryServices.SearchResultCollection = mySearcher.FindAll()
+                        For i As Integer = 0 To lst.Count - 1
+                            rit.Add(lst(i).Properties("name")(0))
+                        Next
+                    End Using
+                End Using
                 Return rit
             End Function
             Public Shared Function ndGetUserNameList(ByVal domainName As String) As List(Of String)
                 Dim rit As New List(Of String)
-                Dim entry As New DirectoryServices.DirectoryEntry("LDAP://" & domainName)
-                Dim mySearcher As New DirectoryServices.DirectorySearcher(entry)
-                mySearcher.Filter = "(objectClass=user)"
-                Dim lst As DirectoryServices.SearchResultCollection = mySearcher.FindAll()
-                For i As Integer = 0 To lst.Count - 1
-                    rit.Add(lst(i).Properties("name")(0))
-                Next
+                Using entry As New DirectoryServices.DirectoryEntry("LDAP://" & domainName), mySearcher As New DirectoryServices.DirectorySearcher(entry)
+                    mySearcher.Filter = "(objectClass=user)"
+                    Using lst As DirectoryServices.SearchResultCollection = mySearcher.FindAll()
+                        For i As Integer = 0 To lst.Count - 1
+                            rit.Add(lst(i).Properties("name")(0))
+                        Next
+                    End Using
+                End Using
                 Return rit
             End Function
             '***************************************************************
@@ -176,8 +179,9 @@ Public Module ndSystem
             End Function
 
             Public Shared Function ndGetCounter(ByVal categoria As String, ByVal contatore As String, ByVal istanza As String, ByVal computer As String) As Single
-                Dim counter As System.Diagnostics.PerformanceCounter = New System.Diagnostics.PerformanceCounter(categoria, contatore, istanza, computer)
-                Return counter.NextValue
+                Using counter As System.Diagnostics.PerformanceCounter = New System.Diagnostics.PerformanceCounter(categoria, contatore, istanza, computer)
+                    Return counter.NextValue
+                End Using
             End Function
 
             Public Shared Function ndGetCounter_HardDiskFreeSpacePerc(ByVal computer As String, ByVal disco As String, ByVal lingua As enLanguage) As Single
@@ -253,21 +257,22 @@ Public Module ndSystem
         Public Class clsNetwork
             Public Shared Function ndPing(ByVal host As String, Optional ByVal timeOut As Integer = -1, Optional ByVal buffer As Byte() = Nothing) As Boolean
                 Dim rit As Boolean = False
-                Dim ping As New System.Net.NetworkInformation.Ping
                 Dim pingReply As System.Net.NetworkInformation.PingReply
-                Try
-                    If timeOut = -1 AndAlso IsNothing(buffer) Then
-                        pingReply = ping.Send(host)
-                    ElseIf IsNothing(buffer) Then
-                        pingReply = ping.Send(host, timeOut)
-                    Else
-                        pingReply = ping.Send(host, timeOut, buffer)
-                    End If
-                    If pingReply.Status = System.Net.NetworkInformation.IPStatus.Success Then
-                        rit = True
-                    End If
-                Catch ex As Exception
-                End Try
+                Using ping As New System.Net.NetworkInformation.Ping
+                    Try
+                        If timeOut = -1 AndAlso IsNothing(buffer) Then
+                            pingReply = ping.Send(host)
+                        ElseIf IsNothing(buffer) Then
+                            pingReply = ping.Send(host, timeOut)
+                        Else
+                            pingReply = ping.Send(host, timeOut, buffer)
+                        End If
+                        If pingReply.Status = System.Net.NetworkInformation.IPStatus.Success Then
+                            rit = True
+                        End If
+                    Catch ex As Exception
+                    End Try
+                End Using
                 Return rit
             End Function
         End Class

@@ -56,6 +56,10 @@ Public Class NsTests
             Assert.Equal("Attenzione", chiesto)
             Assert.True(frm.Visible)
             Assert.Equal("a=1", IO.File.ReadAllLines(f)(0))
+            ' una riga nuova con chiave ripetuta e valore vuoto
+            CType(dgv.DataSource, DataTable).Rows.Add("b", DBNull.Value)
+            btn.PerformClick()
+            Assert.Equal({"a=9", "b="}, IO.File.ReadAllLines(f))
         End Using
     End Sub
 
