@@ -10,6 +10,7 @@ Public Class frmMelaOffline
     Dim stato As Integer = 0
     Dim up As nd_updateSoftware.clsUpdateSoftware
     Dim isToUpdate As clsUpdateSoftware_base.enIsToUpdate
+    Dim tUpdate As Threading.Thread
 
     Private Sub frmMelaOffline_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         tmr.Enabled = True
@@ -28,7 +29,7 @@ Public Class frmMelaOffline
         End If
 
         ' === aggiorna il software
-        Dim tUpdate As New Threading.Thread(AddressOf ndIsToUpdate)
+        tUpdate = New Threading.Thread(AddressOf ndIsToUpdate)
         tUpdate.IsBackground = True 'se l'utente chiude il programma, la thread si chiude
         tUpdate.Start()
 
@@ -100,6 +101,7 @@ Public Class frmMelaOffline
             Dim n As Integer = 0
             While sc.Status <> ServiceProcess.ServiceControllerStatus.Running And n < 100
                 System.Threading.Thread.Sleep(200) 'timeout
+                sc.Refresh()
                 n += 1
             End While
 
@@ -149,7 +151,7 @@ Public Class frmMelaOffline
         Try
             If Not ndSoftwareAggiornato() Then Exit Sub
 
-            login()
+            If Not login() Then Exit Sub
 
             stato = -1 'operazione non permessa
             ndShowButton()
@@ -174,6 +176,9 @@ Public Class frmMelaOffline
             Dim dateDownload As String = ws.ndLockLstAziende(id_users, My.Computer.Name, lstIdAziende.ToArray) 'sarebbe bello che se una tabella non va, torni tutto indietro
             If dateDownload = "" Then
                 ndSetMessage("Scarico dati terminato con errore; riprovare più tardi")
+                stato = 0
+                ndShowButton()
+                If Not IsNothing(sc) Then sc.Start()
                 Exit Sub
             End If
 
@@ -196,7 +201,7 @@ Public Class frmMelaOffline
         End Try
     End Sub
 
-    Private Sub ndSyncVersion(sc As ServiceProcess.ServiceController)
+    Private Sub ndSyncVersion(ByRef sc As ServiceProcess.ServiceController)
         Dim versionWs As String = ws.ndGetVersion(Nothing)
         If versionWs <> cfg.item("versione") Then
             'server
@@ -207,7 +212,10 @@ Public Class frmMelaOffline
             For i As Integer = 0 To lstServices.Length - 1
                 If lstServices(i).ServiceName.Equals("Mela", StringComparison.OrdinalIgnoreCase) Then
                     sc = New ServiceProcess.ServiceController("Mela")
-                    If sc.Status <> ServiceProcess.ServiceControllerStatus.Stopped Then sc.Stop()
+                    If sc.Status <> ServiceProcess.ServiceControllerStatus.Stopped Then
+                        sc.Stop()
+                        sc.WaitForStatus(ServiceProcess.ServiceControllerStatus.Stopped, TimeSpan.FromSeconds(20))
+                    End If
                 End If
             Next
 
@@ -393,7 +401,7 @@ Public Class frmMelaOffline
         Try
             If Not ndSoftwareAggiornato() Then Exit Sub
 
-            login()
+            If Not login() Then Exit Sub
 
             stato = -1 'operazione non permessa
             ndShowButton()
@@ -407,6 +415,11 @@ Public Class frmMelaOffline
             ndSendTablesToServer(uploadCod)
             If ws.ndFinishUpload(uploadCod) Then
                 ndDropTables()
+            Else
+                ndSetMessage("Invio dati terminato con errore; riprovare più tardi")
+                stato = 1
+                ndShowButton()
+                Exit Sub
             End If
 
             MsgBox("Invio dati terminato con successo", MsgBoxStyle.OkOnly, "Fine operazione")
@@ -484,6 +497,7 @@ Public Class frmMelaOffline
 
 
     Private Function ndSoftwareAggiornato() As Boolean
+        tUpdate.Join() 'attende il controllo dell'aggiornamento
         Select Case isToUpdate
 
             Case clsUpdateSoftware_base.enIsToUpdate.Unknown
@@ -516,7 +530,7 @@ Public Class frmMelaOffline
         lblMessage.Refresh()
         Application.DoEvents()
     End Sub
-    Private Sub login()
+    Private Function login() As Boolean
         ws = ndGetWebService()
 
         Dim frm As New frmLogin(cfg, ws.ndGetTableUsers)
@@ -528,10 +542,10 @@ Public Class frmMelaOffline
         Else
             MsgBox("Utente o password non validi", MsgBoxStyle.OkOnly, "Attenzione")
             Application.Exit()
-            End 'Application.Exit non ferma l'operazione in corso
+            Return False 'Application.Exit non ferma l'operazione in corso: il chiamante esce
         End If
-
-    End Sub
+        Return True
+    End Function
 
 
 End Class

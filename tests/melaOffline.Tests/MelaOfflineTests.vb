@@ -138,6 +138,12 @@ Public Class MelaOfflineTests
         'le aziende restano bloccate sul server
         Assert.Equal("", ws.ndLockLstAziende(2, "pc", {2L}))
         Assert.True(ndCtl(frm, "btnInviaDati").Visible)
+        'password errata: l'invio non parte e i dati locali restano
+        password = "errata"
+        titoli.Clear()
+        ndClick("btnInviaDati")
+        Assert.Equal({"Attenzione: Utente o password non validi"}, titoli)
+        Assert.Equal(4, ndConta("clienti"))
     End Sub
 
     <Fact>
@@ -160,6 +166,12 @@ Public Class MelaOfflineTests
         cmd.Parameters.AddWithValue("@id", 1)
         db.ndExeNonQuery(cmd)
         titoli.Clear()
+        'il server non chiude un invio che non conosce: nessun successo, i dati restano da inviare
+        db.ndExeNonQuery("update offLineQuery set uploadCod=99")
+        ndClick("btnInviaDati")
+        Assert.Empty(titoli)
+        Assert.True(ndCtl(frm, "btnInviaDati").Visible)
+        db.ndExeNonQuery("update offLineQuery set uploadCod=0")
         ndClick("btnInviaDati")
         Assert.Equal({"Fine operazione: Invio dati terminato con successo"}, titoli)
         Assert.Equal("Rossi modificato", ws.ndGetTableData("clienti", "select nome from clienti where id=1").Rows(0)(0))
