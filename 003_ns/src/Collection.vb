@@ -26,7 +26,7 @@ Public Module _IEnumerable
     Public Function ndContains(ByVal lst As System.Collections.Generic.IEnumerable(Of String), ByVal stringaDaCercare As String, Optional ByVal blnIgnoreCase As Boolean = True) As Boolean
         If IsNothing(lst) Then Return False
 
-        Dim cmp As StringComparison = CInt(IIf(blnIgnoreCase, StringComparison.OrdinalIgnoreCase, StringComparison.Ordinal))
+        Dim cmp As StringComparison = If(blnIgnoreCase, StringComparison.OrdinalIgnoreCase, StringComparison.Ordinal)
         For Each cur As String In lst
             If stringaDaCercare.Equals(cur, cmp) Then Return True
         Next

@@ -456,9 +456,7 @@ Partial Public Module ndDb
             If IsNothing(t) Then
                 Return ndExeNonQuery(qry)
             Else
-                ' CInt narrows the helper's result and throws if it is outside the Integer
-                ' range.
-                Return CInt(_DbTransaction.ndExeNonQuery(t, qry))
+                Return _DbTransaction.ndExeNonQuery(t, qry)
             End If
         End Function
 
