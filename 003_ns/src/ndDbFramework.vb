@@ -1072,47 +1072,47 @@ Partial Public Module ndDb
             Private Function ndGetOleDbTypeFromProviderType(ByVal providerType As String) As OleDbType
                 Select Case providerType.ToLower
                     Case "bit"
-                        Return OleDbType.SmallInt
+                        Return SqlDbType.Bit
                     Case "tinyint"
-                        Return OleDbType.BigInt
+                        Return SqlDbType.TinyInt
                     Case "smallint"
-                        Return OleDbType.TinyInt
+                        Return SqlDbType.SmallInt
                     Case "int"
-                        Return OleDbType.BSTR
+                        Return SqlDbType.Int
                     Case "bigint"
-                        Return OleDbType.Empty
+                        Return SqlDbType.BigInt
                     Case "real"
-                        Return OleDbType.IUnknown
+                        Return SqlDbType.Real
                     Case "float"
-                        Return OleDbType.Currency
+                        Return SqlDbType.Float
                     Case "smallmoney"
-                        Return OleDbType.UnsignedTinyInt
+                        Return SqlDbType.SmallMoney
                     Case "money"
-                        Return OleDbType.IDispatch
+                        Return SqlDbType.Money
                     Case "numeric", "decimal"
-                        Return OleDbType.Double
+                        Return SqlDbType.Decimal
                     Case "smalldatetime"
-                        Return CType(15, OleDbType)
+                        Return SqlDbType.SmallDateTime
                     Case "datetime"
-                        Return OleDbType.Single
+                        Return SqlDbType.DateTime
                     Case "char"
-                        Return OleDbType.Integer
+                        Return SqlDbType.Char
                     Case "varchar"
-                        Return CType(22, OleDbType)
+                        Return SqlDbType.VarChar
                     Case "text"
-                        Return OleDbType.UnsignedSmallInt
+                        Return SqlDbType.Text
                     Case "nchar"
-                        Return OleDbType.Error
+                        Return SqlDbType.NChar
                     Case "nvarchar"
-                        Return OleDbType.Variant
+                        Return SqlDbType.NVarChar
                     Case "ntext"
-                        Return OleDbType.Boolean
+                        Return SqlDbType.NText
                     Case "binary"
-                        Return CType(1, OleDbType)
+                        Return SqlDbType.Binary
                     Case "varbinary"
-                        Return OleDbType.UnsignedBigInt
+                        Return SqlDbType.VarBinary
                     Case "image"
-                        Return OleDbType.Date
+                        Return SqlDbType.Image
                     Case Else
                         Throw New Exception("ProviderType non riconosciuto")
                 End Select
