@@ -26,20 +26,16 @@ Public Module _byteArray
     Public Function ndDecrypt(ByVal arrByte() As Byte) As Byte()
         Dim r As System.Security.Cryptography.Rijndael = System.Security.Cryptography.Rijndael.Create()
         r.BlockSize = 256
-        Dim rit() As Byte
         Dim transform As System.Security.Cryptography.ICryptoTransform = r.CreateDecryptor(costanti.k2, costanti.i2)
-        rit = transform.TransformFinalBlock(arrByte, 0, arrByte.Length)
-        Return rit
+        Return transform.TransformFinalBlock(arrByte, 0, arrByte.Length)
     End Function
 
     <System.Runtime.CompilerServices.Extension()> _
     Public Function ndDecrypt(ByVal arrByte() As Byte, ByVal k() As Byte, ByVal i() As Byte) As Byte()
         Dim r As System.Security.Cryptography.Rijndael = System.Security.Cryptography.Rijndael.Create()
         r.BlockSize = 256
-        Dim rit() As Byte
         Dim transform As System.Security.Cryptography.ICryptoTransform = r.CreateDecryptor(k, i)
-        rit = transform.TransformFinalBlock(arrByte, 0, arrByte.Length)
-        Return rit
+        Return transform.TransformFinalBlock(arrByte, 0, arrByte.Length)
     End Function
 
     <System.Runtime.CompilerServices.Extension()> _
@@ -92,9 +88,9 @@ Public Module _byteArray
 #Region "Serialize"
     <System.Runtime.CompilerServices.Extension()>
     Public Function ndDeserialize(ByVal flusso() As Byte) As Object
-        Dim b2 As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-        Dim save As New System.IO.MemoryStream(flusso)
-        Return b2.Deserialize(save)
+        Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+        Dim stream As New System.IO.MemoryStream(flusso)
+        Return formatter.Deserialize(stream)
     End Function
 
 #End Region
@@ -126,7 +122,7 @@ Public Module _byteArray
         Dim read As New System.IO.MemoryStream(dati)
         Using str As New System.IO.Compression.GZipStream(read, System.IO.Compression.CompressionMode.Decompress, True)
             Do
-                bytesOutput = str.Read(result, 0, 1000)
+                bytesOutput = str.Read(result, 0, result.Length)
                 If bytesOutput = 0 Then Exit Do
                 streamOutput.Write(result, 0, bytesOutput)
             Loop

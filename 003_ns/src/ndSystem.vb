@@ -34,8 +34,7 @@ Public Module ndSystem
             ''' </summary>
             Public Shared Function ndCheckWindowsUser(ByVal userName As String, ByVal domain As String, ByVal pwd As String) As Boolean
                 Dim tok As IntPtr = IntPtr.Zero
-                Dim rit As Boolean = LogonUser(userName, domain, pwd, LOGON32_LOGON_NETWORK, LOGON32_PROVIDER_DEFAULT, tok)
-                If rit Then
+                If LogonUser(userName, domain, pwd, LOGON32_LOGON_NETWORK, LOGON32_PROVIDER_DEFAULT, tok) Then
                     CloseHandle(tok)
                     Return True
                 Else
@@ -106,11 +105,7 @@ Public Module ndSystem
             '***************************************************************
             Public Shared Function ndGetSid(ByVal domain As DirectoryServices.ActiveDirectory.Domain) As System.Security.Principal.SecurityIdentifier
                 If IsNothing(domain) Then Return Nothing
-                Dim rit As System.Security.Principal.SecurityIdentifier
-                Dim tmp As Object
-                tmp = domain.GetDirectoryEntry().Properties("objectSid").Value()
-                rit = New System.Security.Principal.SecurityIdentifier(tmp, 0)
-                Return rit
+                Return New System.Security.Principal.SecurityIdentifier(domain.GetDirectoryEntry().Properties("objectSid").Value(), 0)
             End Function
             Public Shared Function ndGetSid(ByVal userOrGroup As String) As System.Security.Principal.SecurityIdentifier
                 Dim acc As New System.Security.Principal.NTAccount(userOrGroup)
