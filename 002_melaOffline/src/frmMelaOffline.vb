@@ -93,8 +93,7 @@ Public Class frmMelaOffline
 
         Try
             '  controllo servizio
-            Dim sc As ServiceProcess.ServiceController = Nothing
-            sc = New ServiceProcess.ServiceController("Mela")
+            Dim sc As New ServiceProcess.ServiceController("Mela")
             If sc.Status <> ServiceProcess.ServiceControllerStatus.Running Then
                 sc.Start()
             End If
@@ -119,8 +118,7 @@ Public Class frmMelaOffline
 
     Private Sub ndFileSync(ByVal ws As ndWsMela)
 
-        Dim lstFiles As New Dictionary(Of String, Object)
-        lstFiles = _byteArray.ndDeserialize(ws.ndGetFilesHash(Nothing))
+        Dim lstFiles As Dictionary(Of String, Object) = _byteArray.ndDeserialize(ws.ndGetFilesHash(Nothing))
         Dim path As String = IO.Path.Combine(cfg.item("melaOfflinePath"), "server")
 
         For i As Integer = 0 To lstFiles.Count - 1
@@ -182,11 +180,11 @@ Public Class frmMelaOffline
                 Exit Sub
             End If
 
-            Dim ddd As Date
-            Date.TryParseExact(dateDownload, "yyyyMMddHHmmss", Nothing, Globalization.DateTimeStyles.None, ddd)
+            Dim dataDownload As Date
+            Date.TryParseExact(dateDownload, "yyyyMMddHHmmss", Nothing, Globalization.DateTimeStyles.None, dataDownload)
 
             'prepara db step 2
-            ndPrepareDb2(lstIdAziende, ddd)
+            ndPrepareDb2(lstIdAziende, dataDownload)
 
             MsgBox("Scarico riuscito", MsgBoxStyle.OkOnly, "Fine operazione")
 
@@ -317,14 +315,14 @@ Public Class frmMelaOffline
 
     Private Sub ndPrepareDb2(ByVal lstIdAziende As List(Of Long), ByVal dateDownload As Date)
 
-        Dim i As Long
+        Dim firstId As Long
         Dim idIncr As Integer = 10000000
 
         'utilizzo cmd con transazioni online
         Dim cmd As SqlClient.SqlCommand = Nothing
 
         'lock id
-        i = ws.ndNewId(idIncr)
+        firstId = ws.ndNewId(idIncr)
         'esegui insert 
         Using cn As SqlClient.SqlConnection = db.ndOpenCn
             Dim t As SqlClient.SqlTransaction = cn.BeginTransaction
@@ -336,10 +334,10 @@ Public Class frmMelaOffline
             For idx As Integer = 0 To lstIdAziende.Count - 1
                 Dim id_aziende As Long = lstIdAziende(idx)
                 cmd.CommandText = "Insert Into aziendeOffLine (id,id_Aziende,id_Users,dateDownload,pcDownload) " & _
-                                           "Values (" & i + idx & "," & id_aziende & "," & id_users & ",@dateDownload,@pcDownload)"
+                                           "Values (" & firstId + idx & "," & id_aziende & "," & id_users & ",@dateDownload,@pcDownload)"
                 cmd.ndExeNonQuery()
             Next
-            t.ndExeNonQuery("Update _id Set id=" & i + lstIdAziende.Count & ",idMaxUsable=" & i + idIncr - 1)
+            t.ndExeNonQuery("Update _id Set id=" & firstId + lstIdAziende.Count & ",idMaxUsable=" & firstId + idIncr - 1)
             t.Commit()
         End Using
     End Sub
